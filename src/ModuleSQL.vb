@@ -69,8 +69,8 @@ Module ModuleSQL
 
             Dim builder As New SqlConnectionStringBuilder
             builder.DataSource = dataSource
-            builder.InitialCatalog = IIf(db.Length > 0, db, fields(1))
-            builder.UserID = IIf(fields.Length > 5, fields(5), "sa")
+            builder.InitialCatalog = If(db.Length > 0, db, fields(1))
+            builder.UserID = If(fields.Length > 5, fields(5), "sa")
             builder.Password = pw
             Using sqlConnection As New SqlConnection(builder.ConnectionString)
                 sqlConnection.Open()
