@@ -28,6 +28,17 @@ Namespace My
 #End If
 #End Region
 
+        ' Mono's data binding follows a bound property through its <name>Changed event alone, so the
+        ' textboxes bound to a1 and a2 hear of a change made in code through these.
+        Public Event a1Changed As Global.System.EventHandler
+        Public Event a2Changed As Global.System.EventHandler
+
+        Protected Overrides Sub OnPropertyChanged(sender As Object, e As Global.System.ComponentModel.PropertyChangedEventArgs)
+            MyBase.OnPropertyChanged(sender, e)
+            If e.PropertyName = "a1" Then RaiseEvent a1Changed(Me, e)
+            If e.PropertyName = "a2" Then RaiseEvent a2Changed(Me, e)
+        End Sub
+
         Public Shared ReadOnly Property [Default]() As MySettings
             Get
 #If _MyType = "WindowsForms" Then
