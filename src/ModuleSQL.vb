@@ -32,9 +32,10 @@ Module ModuleSQL
             Dim fields() As String = ip.Split(","c)
             Dim host As String = fields(0)
             Dim ddnsPw As String = ""
-            If host.IndexOf("&pw=") > -1 Then
-                ddnsPw = IsEncryptString(host.Substring(host.IndexOf("&pw=") + 4), 5, False)
-                host = host.Substring(0, host.IndexOf("&pw="))
+            Dim pwAt As Integer = host.IndexOf("&pw=")
+            If pwAt > -1 Then
+                ddnsPw = IsEncryptString(host.Substring(pwAt + 4), 5, False)
+                host = host.Substring(0, pwAt)
             End If
 
             If DDNS Then

@@ -162,17 +162,20 @@ Module Program
         Dim nameLength As Integer = r.ReadUInt16()
         If nameLength = &HFFFF Then r.ReadUInt16() Else r.ReadBytes(nameLength * 2)
         r.ReadUInt16()
-        Dim values As New List(Of Object)
+        ' The first two values are the statement and its parameter list; the rest are the values.
+        Dim statement As String = Nothing
+        Dim count As Integer = 0
         Dim parameters As New List(Of SqliteParameter)
         While r.BaseStream.Position < r.BaseStream.Length
             Dim name As String = Encoding.Unicode.GetString(r.ReadBytes(r.ReadByte() * 2))
             r.ReadByte()
             Dim value As Object = ReadValue(r)
-            values.Add(value)
+            count += 1
+            If count = 1 Then statement = CStr(value)
             If TypeOf value Is DateTime Then value = CDate(value).ToString("yyyy-MM-dd HH:mm:ss.fff", Inv)
-            If values.Count > 2 Then parameters.Add(New SqliteParameter(name, value))
+            If count > 2 Then parameters.Add(New SqliteParameter(name, value))
         End While
-        Return Run(db, CStr(values(0)), parameters)
+        Return Run(db, statement, parameters)
     End Function
 
     ' Reads one parameter's TYPE_INFO and value.
