@@ -136,10 +136,10 @@ Public Class FormBeta
                                 Try
                                     Dim FieldType As Object = reader.GetFieldType(i).Name
 
-                                    Dim FieldValue As Object = ""
+                                    Dim FieldValue As Object = DBNull.Value
                                     Dim FieldName As Object = ""
-                                    ' A DBNull column keeps the initial "" as its value, so nulls
-                                    ' are sent as an empty string, not as NULL.
+                                    ' A DBNull column keeps the initial DBNull, so nulls are sent
+                                    ' as NULL.
                                     If (reader.IsDBNull(i) = False) Then
                                         FieldValue = reader.GetValue(i)
                                     End If
@@ -189,6 +189,9 @@ Public Class FormBeta
                         ' would add a second parameter with the same name.
                         tableCommand.Parameters.Clear()
                     End While
+                    reader.Close()
+                    Command.Dispose()
+                    sqlConnection2.Close()
 
 
                 Catch ex As Exception
@@ -218,8 +221,9 @@ Public Class FormBeta
                     End If
 
                 Catch ex As Exception
-
-
+                    If (ListBoxInfo Is Nothing) = False Then
+                        ListBoxInfo.Items.Add(Now & "  错误5： " & ex.Message)
+                    End If
                 End Try
             End Using
         End Using

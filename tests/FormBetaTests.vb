@@ -101,6 +101,7 @@ Public Class FormBetaTests
         Execute(Source, Orders)
         Form.ButtonORd.PerformClick()
         Assert.Equal({"12|12|7|11.0000|已结账"}, Rows(Target, "select OrderID, FacturaID, CustomerID, SubTotal, Status from Orders"))
+        Assert.Equal({"12"}, Rows(Target, "select OrderID from Orders where RequiredDate is null and Discount is null"))
     End Sub
 
     <Fact>
