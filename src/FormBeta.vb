@@ -235,7 +235,7 @@ Public Class FormBeta
 
     End Sub
 
-    Private Sub ButtonCB_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonORd.Click
+    Private Sub ButtonORd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonORd.Click
 
         ord()
     End Sub
@@ -250,7 +250,7 @@ Public Class FormBeta
 
     End Sub
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonOrd2.Click
+    Private Sub ButtonOrd2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonOrd2.Click
 
 
         ord2()
@@ -262,7 +262,7 @@ Public Class FormBeta
         imp_datas(" [Order Details]", " [Order Details]", "SELECT  Orders.FacturaID as OrderID, [Order Details].ProductID, [Order Details].BarCode, [Order Details].UserCode,[Order Details].ProductName, [Order Details].UnitPricePuchase, [Order Details].UnitPrice, [Order Details].Discount,[Order Details].EDiscount, [Order Details].Quantity, [Order Details].QuantityPerUnit2nd, [Order Details].QuantityPerUnit,[Order Details].Bultos2nd, [Order Details].Bultos, [Order Details].Tax, [Order Details].TaxC, [Order Details].PriceBase,[Order Details].PriceIncTax, [Order Details].fjson FROM    [Order Details] INNER JOIN Orders ON [Order Details].OrderID = Orders.OrderID WHERE (Orders.FacturaID <> 0)  and Orders.Status=N'已结账'  order by Orders.FacturaID ", , "INSERT INTO [Order Details] ([OrderID], [ProductID], [BarCode], [UserCode], [ProductName],[UnitPricePuchase], [UnitPrice], [Discount],[EDiscount],[Quantity],[QuantityPerUnit2nd],[QuantityPerUnit],[Bultos2nd],[Bultos] ,[Tax], [TaxC],[PriceBase],[PriceIncTax],[fjson] ) VALUES (@OrderID, @ProductID, @BarCode, @UserCode, @ProductName,@UnitPricePuchase, @UnitPrice, @Discount,@EDiscount,@Quantity,@QuantityPerUnit2nd,@QuantityPerUnit,@Bultos2nd,@Bultos ,@Tax, @TaxC,@PriceBase,@PriceIncTax,@fjson)", , Me.ListBoxMSG)
     End Sub
 
-    Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonCUS.Click
+    Private Sub ButtonCUS_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonCUS.Click
 
 
         cus()
@@ -271,7 +271,7 @@ Public Class FormBeta
         imp_datas(" Customers", " Customers", "SELECT [CustomerID] ,[CompanyName],[ContactName],[Address],[AddressNumber],[City],[Region],[PostalCode],[Phone],[Fax],[Discount],[Remark],[TaxNumber],[TaxType],[AttachTax],[PriceType],[VIPID],[EmployeeID],[email],[Address2],[Address3],[Address4],[fjson]  FROM [Customers]  order by CustomerID ", , "INSERT INTO [Customers] ([CustomerID] ,[CompanyName],[ContactName],[Address],[AddressNumber],[City],[Region],[PostalCode],[Phone],[Fax],[Discount],[Remark],[TaxNumber],[TaxType],[AttachTax],[PriceType],[VIPID],[EmployeeID],[email],[Address2],[Address3],[Address4],[fjson] ) VALUES (@CustomerID ,@CompanyName,@ContactName,@Address,@AddressNumber,@City,@Region,@PostalCode,@Phone,@Fax,@Discount,@Remark,@TaxNumber,@TaxType,@AttachTax,@PriceType,@VIPID,@EmployeeID,@email,@Address2,@Address3,@Address4,@fjson)", , ListBoxMSG, True)
     End Sub
 
-    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonCra.Click
+    Private Sub ButtonCra_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonCra.Click
 
         clea()
     End Sub
@@ -354,7 +354,7 @@ Public Class FormBeta
     ''' Both connection textboxes are bound to a1 and a2, so clearing the settings also empties
     ''' them.
     ''' </summary>
-    Private Sub Button1_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         My.Settings.a1 = ""
         My.Settings.a2 = ""
     End Sub
