@@ -59,7 +59,6 @@ Public Class FormBeta
         If (ListBoxInfo Is Nothing) = False Then
             ListBoxInfo.Items.Add(Now & "  imp_datas Start： " & tablename)
         End If
-        Dim refStr As String = ""
 
         ' With no conStr given, the source is built from d1 and TextBoxYuan. The target is always
         ' built from d2 and TextBoxMubiao.
@@ -77,10 +76,6 @@ Public Class FormBeta
                     If (sqlConnection.State <> ConnectionState.Open) Then
                         sqlConnection.Open()
                     End If
-                    Dim sql_1 As String = ""
-
-                    Dim SQL_L As String = ""
-
                     Dim sqlConnection2 As New SqlConnection(conStr)
 
                     sqlConnection2.Open()
@@ -94,8 +89,7 @@ Public Class FormBeta
                         insertSQL = "insert into Orders (OrderID,[CustomerID], [EmployeeID], [OrderDate],  [Final], [Status],  [FacturaID], [AlbaranID], [RequiredDate],  [ShipName], [ShipAddress],   [Remark],  [SubTotal], [ValueAddTax], [Receivd], [PayMode], [Cash], [VISA],  [PayOthers], [TaxInclude],  [Profits], [TaxC], [PriceBase],  [FacturaID2], [FacturaID3],  [Bank], [TaxType],   [PriceIncTax], [AttachTax],[ShipPostalCode],[Discount]) values(@OrderID,@CustomerID, @EmployeeID, @OrderDate,  @Final, @Status,  @FacturaID, @AlbaranID, @RequiredDate,  @ShipName, @ShipAddress,   @Remark,  @SubTotal, @ValueAddTax, @Receivd, @PayMode, @Cash, @VISA,  @PayOthers, @TaxInclude,  @Profits, @TaxC, @PriceBase,  @FacturaID2, @FacturaID3,  @Bank, @TaxType,   @PriceIncTax, @AttachTax,@ShipPostalCode,@Discount)"
                     End If
 
-                    SQL_L = SelectSQl
-                    Dim Command As New SqlCommand(SQL_L, sqlConnection2)
+                    Dim Command As New SqlCommand(SelectSQl, sqlConnection2)
                     Dim reader As SqlDataReader
 
                     reader = Command.ExecuteReader()
@@ -126,25 +120,19 @@ Public Class FormBeta
 
                     Dim icount As Integer = 0
                     While reader.Read()
-                        Dim strTemp As String = ""
-
-                        Dim tempstr As String = ""
                         ' When a row fails, the error is logged and the loop moves on to the next
                         ' row, so failed rows are left out of the committed data.
                         Try
                             For i As Integer = 0 To reader.FieldCount - 1 '每行列循环
                                 Try
-                                    Dim FieldType As Object = reader.GetFieldType(i).Name
-
                                     Dim FieldValue As Object = DBNull.Value
-                                    Dim FieldName As Object = ""
                                     ' A DBNull column keeps the initial DBNull, so nulls are sent
                                     ' as NULL.
                                     If (reader.IsDBNull(i) = False) Then
                                         FieldValue = reader.GetValue(i)
                                     End If
 
-                                    FieldName = reader.GetName(i)
+                                    Dim FieldName As String = reader.GetName(i)
 
 
                                     Dim dbpar As New SqlParameter
@@ -325,9 +313,7 @@ Public Class FormBeta
             ' the current text is kept.
             FormRemoteConStrAgente.ShowDialog()
             If (FormRemoteConStrAgente.DialogResult = Windows.Forms.DialogResult.OK) Then
-                Dim ss As String = FormRemoteConStrAgente.constr
-
-                TextBoxYuan.Text = ss
+                TextBoxYuan.Text = FormRemoteConStrAgente.constr
             End If
 
         Catch ex As Exception
@@ -340,9 +326,7 @@ Public Class FormBeta
         Try
             FormRemoteConStrAgente.ShowDialog()
             If (FormRemoteConStrAgente.DialogResult = Windows.Forms.DialogResult.OK) Then
-                Dim ss As String = FormRemoteConStrAgente.constr
-
-                TextBoxMubiao.Text = ss
+                TextBoxMubiao.Text = FormRemoteConStrAgente.constr
             End If
 
         Catch ex As Exception
