@@ -33,9 +33,9 @@ Public Class FormRemoteConStrAgente
         constr = constr & IIf(TextBoxDbUser.Text = "sa", "", "," & TextBoxDbUser.Text)
         sql(CheckBoxSQLDDNS1.Checked, constr, False)
     End Sub
-    Private Sub sql(DDNS As Boolean, ip As String, save As Boolean)
+    Private Sub sql(DDNS As Boolean, compactString As String, save As Boolean)
         Cursor = Cursors.WaitCursor
-        Dim ss As String = exp_sql_ConnectionString(DDNS, ip, "")
+        Dim ss As String = exp_sql_ConnectionString(DDNS, compactString, "")
         Select Case ss
             Case "WebF"
                 If My.Settings.Language = "es-ES" Then

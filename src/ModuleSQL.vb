@@ -27,9 +27,9 @@ Module ModuleSQL
     ''' "WebF" when the DDNS service cannot be reached, "F" when it refuses, or "连接错误：" and the
     ''' error's message.
     ''' </summary>
-    Public Function exp_sql_ConnectionString(ByVal DDNS As Boolean, ByVal ip As String, ByVal db As String) As String
+    Public Function exp_sql_ConnectionString(ByVal DDNS As Boolean, ByVal compactString As String, ByVal db As String) As String
         Try
-            Dim fields() As String = ip.Split(","c)
+            Dim fields() As String = compactString.Split(","c)
             Dim host As String = fields(0)
             Dim ddnsPw As String = ""
             Dim pwAt As Integer = host.IndexOf("&pw=")
